@@ -32,7 +32,7 @@ Public Class frmCorrPatient
 
     Private Sub frmCorrPatient_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         LoadConfig()
-       
+        setGridex()
     End Sub
 
     Private Sub btnSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearch.Click
