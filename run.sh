@@ -10,14 +10,12 @@ if ! dpkg -s mono-devel xvfb firebird3.0-server >/dev/null 2>&1; then
     apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y mono-devel xvfb firebird3.0-server
 fi
 if ! (echo >/dev/tcp/127.0.0.1/3050) 2>/dev/null; then
+    # SYSDBA gets the program's password while the stopped server leaves the security database free.
+    echo "create or alter user SYSDBA password '$ISC_PASSWORD';" |
+        su -s /bin/sh firebird -c "isql-fb -q -user SYSDBA /var/lib/firebird/3.0/system/security3.fdb"
+    sed -i "s/^ISC_PASSWORD=.*/ISC_PASSWORD=\"$ISC_PASSWORD\"/" /etc/firebird/3.0/SYSDBA.password
     su -s /bin/sh firebird -c /usr/sbin/firebird >/dev/null 2>&1 &
     until (echo >/dev/tcp/127.0.0.1/3050) 2>/dev/null; do sleep 1; done
-fi
-PWFILE=/etc/firebird/3.0/SYSDBA.password
-OLD=$(. $PWFILE; echo "$ISC_PASSWORD")
-if [ "$OLD" != "$ISC_PASSWORD" ]; then
-    gsec -user sysdba -password "$OLD" -modify sysdba -pw "$ISC_PASSWORD"
-    sed -i "s/^ISC_PASSWORD=.*/ISC_PASSWORD=\"$ISC_PASSWORD\"/" $PWFILE
 fi
 createdb() {
     echo "create database '127.0.0.1:$1' default character set UTF8;" | isql-fb -q
