@@ -15,7 +15,7 @@ if ! (echo >/dev/tcp/127.0.0.1/3050) 2>/dev/null; then
         su -s /bin/sh firebird -c "isql-fb -q -user SYSDBA /var/lib/firebird/3.0/system/security3.fdb"
     sed -i "s/^ISC_PASSWORD=.*/ISC_PASSWORD=\"$ISC_PASSWORD\"/" /etc/firebird/3.0/SYSDBA.password
     su -s /bin/sh firebird -c /usr/sbin/firebird >/dev/null 2>&1 &
-    until (echo >/dev/tcp/127.0.0.1/3050) 2>/dev/null; do sleep 1; done
+    for i in {1..30}; do (echo >/dev/tcp/127.0.0.1/3050) 2>/dev/null && break || sleep 1; done
 fi
 createdb() {
     echo "create database '127.0.0.1:$1' default character set UTF8;" | isql-fb -q
