@@ -1,5 +1,3 @@
-Imports System.Collections
-
 <TestFixture>
 Public Class DatabaseTests
 

@@ -1,5 +1,3 @@
-Imports FirebirdSql.Data.FirebirdClient
-
 ''' <summary>
 ''' Joins the tests to the database as the program does: the test database's path goes into
 ''' LocalMachine\Software\OBROVIK, and the default form's Load reads it into DBPath.

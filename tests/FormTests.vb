@@ -1,11 +1,9 @@
-Imports System.Reflection
-
 <TestFixture>
 Public Class FormTests
     Private f As frmCorrPatient
 
     <SetUp>
-    Public Sub SearchAll()
+    Public Sub SearchSmiths()
         Reset({1, "SMITH", "JOHN", "1"}, {2, "SMITH", "JON", "0"})
         f = LoadedForm()
         f.btnRestart.PerformClick()
@@ -14,7 +12,7 @@ Public Class FormTests
     End Sub
 
     Private Function RowOf(ByVal id As Integer) As DataGridViewRow
-        For Each row As Windows.Forms.DataGridViewRow In f.GridEX1.Rows
+        For Each row As DataGridViewRow In f.GridEX1.Rows
             If DirectCast(row.DataBoundItem, Patient).ID = id Then Return row
         Next
         Return Nothing
@@ -22,7 +20,7 @@ Public Class FormTests
 
     Private Function DoubleClick(ByVal id As Integer) As Patient
         f.GridEX1.CurrentCell = RowOf(id).Cells(0)
-        GetType(Windows.Forms.Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.GridEX1, {EventArgs.Empty})
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.GridEX1, {EventArgs.Empty})
         Return RowOf(id).DataBoundItem
     End Function
 

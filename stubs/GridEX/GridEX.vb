@@ -1,10 +1,6 @@
 ' Stand-in for Janus GridEX, the commercial grid that no package registry serves. It holds only
 ' the members that frmCorrPatient uses and hands the grid's work on to DataGridView; designer
 ' settings with no DataGridView counterpart are only held.
-Imports System.Collections.Generic
-Imports System.Drawing
-Imports System.Windows.Forms
-
 Public Enum InheritableBoolean
     [Default]
     [True]
@@ -56,7 +52,6 @@ Public Class GridEXLayout
 End Class
 
 Public Class GridEXColumn
-    Public Key As String
     Public DataMember As String
 End Class
 
@@ -145,7 +140,7 @@ Public Class GridEX
             Columns.Clear()
             For Each line As String In Value.LayoutString.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                 Dim parts() As String = line.Trim().Split("|"c)
-                RootTable.Columns.Add(parts(0), New GridEXColumn With {.Key = parts(0), .DataMember = parts(1)})
+                RootTable.Columns.Add(parts(0), New GridEXColumn With {.DataMember = parts(1)})
                 Columns.Add(New DataGridViewTextBoxColumn With {.Name = parts(0), .DataPropertyName = parts(1), .HeaderText = parts(2)})
             Next
         End Set
