@@ -76,7 +76,7 @@ Public Class DatabaseTests
     <Test>
     Public Sub Merge_FailingUpdateRollsBackEverything()
         FillMergeData()
-        FirebirdSql.Data.FirebirdClient.FbConnection.ClearAllPools()
+        FbConnection.ClearAllPools()
         Exec("drop table PATIENT_VACC_CARE_PLAN")
         Try
             Assert.Catch(Sub() PatientDBLayer.MergePatient(New Patient(1), New Patient(2)))
