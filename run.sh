@@ -3,7 +3,8 @@
 # bash run.sh start: Firebird up, the database and DBPath made where missing, then the window.
 set -e
 cd "$(dirname "$0")"
-export ISC_USER=SYSDBA ISC_PASSWORD=YOUR_DB_PASSWORD # the password PatientDBLayer.connStr holds
+# SYSDBA's password is the program's DBPassword setting in src/App.config.
+export ISC_USER=SYSDBA ISC_PASSWORD=$(grep -A1 '"DBPassword"' src/App.config | sed -n 's:.*<value>\(.*\)</value>.*:\1:p')
 DATA=/var/lib/firebird/3.0/data
 
 if ! dpkg -s mono-devel xvfb firebird3.0-server >/dev/null 2>&1; then

@@ -361,7 +361,7 @@ Public Class DBFunction
 
         ic.Save(Img)
 
-        buf = Img.GetBuffer()
+        buf = Img.ToArray()
         Img.Close()
         Return buf
     End Function
@@ -633,12 +633,13 @@ Public Class DBFunction
 
     Public Shared Function BoolToDB(ByVal str As String) As String
         ' Matches "true" and "false" in any letter case and writes the quoted digit '1' or '0'.
+        ' Anything else is written as SQL null.
         If StrComp(str, "true", CompareMethod.Text) = 0 Then
             Return "'" & "1" & "'"
         ElseIf StrComp(str, "false", CompareMethod.Text) = 0 Then
             Return "'" & "0" & "'"
         Else
-            Return "'" & "null" & "'"
+            Return "null"
         End If
     End Function
 

@@ -535,10 +535,10 @@ Public Class Patient
 
             i = dTo.Day
 
-            ' The one-month correction is skipped when the remainder is zero, so the year count is
-            ' never reduced here.
-            If (Me.DOB.Day > i) And (Mths <> 0) Then
-                Mths = Mths - 1
+            ' The one-month correction borrows from the years when the remainder is zero.
+            If (Me.DOB.Day > i) And (intAge <> 0) Then
+                Yr = Math.Floor((intAge - 1) / 12)
+                Mths = (intAge - 1) Mod 12
             End If
             rtnint = 0
             If Yr > 1 Then
@@ -553,8 +553,8 @@ Public Class Patient
     End Property
 
     ''' <summary>
-    ''' Whole years from the same month count with no day correction, so the value goes up at the
-    ''' start of the birth month. Example: born 20 Jun 2000, on 10 Jun 2023 this gives 23.
+    ''' Whole years, counted up on the birth day. Example: born 20 Jun 2000, on 10 Jun 2023 this
+    ''' gives 22.
     ''' </summary>
     Public ReadOnly Property Age() As Integer
         Get
@@ -577,6 +577,7 @@ Public Class Patient
 
             i = dTo.Day
             If isveryold = True Then i = 1
+            If (Me.DOB.Day > i) And (Mths = 0) And (Yr > 0) Then Yr = Yr - 1
 
             Return Yr
         End Get

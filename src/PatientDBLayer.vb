@@ -121,10 +121,10 @@ Public Class PatientDBLayer
     Public Shared ReadOnly Property connStr() As String
         Get
             ' The database path comes from frmCorrPatient.DBPath when the string is built, so it
-            ' must be set before any call here.
+            ' must be set before any call here. The user and password come from App.config.
             Return ("Connection lifetime=10;Pooling=true;MinPoolSize=0;MaxPoolSize=10;" & _
                     "Database=" & frmCorrPatient.DBPath & ";" & _
-                    String.Format(m_connStrPrefix, "sysdba", "YOUR_DB_PASSWORD") & _
+                    String.Format(m_connStrPrefix, My.Settings.DBUser, My.Settings.DBPassword) & _
                     "127.0.0.1")
         End Get
     End Property

@@ -62,9 +62,10 @@ Public Class frmCorrPatient
 
     Private Sub selectPat(ByVal pat As Patient)
         ' In step 2, double-clicks are ignored, so Restart is the only way to change either pick.
+        ' In step 1, the kept patient cannot be picked again as its own duplicate.
         If mMode = 0 Then
             setCorrectPat(pat)
-        ElseIf mMode = 1 Then
+        ElseIf mMode = 1 AndAlso pat.ID <> mCorrectPat.ID Then
             setWrongPat(pat)
         End If
     End Sub

@@ -18,6 +18,10 @@ Public Class DatabaseTests
     Public Sub Start_DefaultFormLoadReadsDBPathFromRegistry()
         Assert.AreEqual(TestDbPath, LoadedForm().DBPath)
         StringAssert.Contains("Database=" & TestDbPath & ";", PatientDBLayer.connStr)
+        Dim password As String = New FbConnectionStringBuilder(PatientDBLayer.connStr).Password
+        Dim latin1 As Text.Encoding = Text.Encoding.GetEncoding(28591)
+        Dim exe As String = latin1.GetString(IO.File.ReadAllBytes(GetType(PatientDBLayer).Assembly.Location))
+        Assert.AreEqual(-1, exe.IndexOf(latin1.GetString(Text.Encoding.Unicode.GetBytes(password)), StringComparison.Ordinal))
     End Sub
 
     <Test>

@@ -1,6 +1,8 @@
 ''' <summary>
 ''' Joins the tests to the database as the program does: the test database's path goes into
-''' LocalMachine\Software\OBROVIK, and the default form's Load reads it into DBPath.
+''' LocalMachine\Software\OBROVIK, and the default form's Load reads it into DBPath. The NUnit
+''' host loads System.Web, so Mono's settings provider skips Tests.dll.config (src/App.config):
+''' its settings are handed to My.Settings here.
 ''' </summary>
 Module Db
     Public ReadOnly TestDbPath As String = Environment.GetEnvironmentVariable("PATIENTMERGE_TEST_DB")
@@ -9,6 +11,11 @@ Module Db
         Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\OBROVIK")
             key.SetValue("DBPath", TestDbPath)
         End Using
+        Dim cfg As New Xml.XmlDocument
+        cfg.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
+        For Each setting As Xml.XmlElement In cfg.SelectNodes("//PatientMerge.My.MySettings/setting")
+            Global.PatientMerge.My.MySettings.Default(setting.GetAttribute("name")) = setting.InnerText.Trim()
+        Next
         Global.PatientMerge.My.MyProject.Forms.frmCorrPatient.Show()
         Return Global.PatientMerge.My.MyProject.Forms.frmCorrPatient
     End Function

@@ -27,6 +27,8 @@ Public Class FormTests
     <Test>
     Public Sub DoubleClicks_PickKeptThenDuplicate_RestartClears()
         Dim kept As Patient = DoubleClick(1)
+        DoubleClick(1)
+        Assert.AreEqual("", f.lblWrongPatient.Text)
         Assert.AreEqual(frmCorrPatient.GetPatDetail(kept), f.lblCorrectPatient.Text)
         Assert.AreEqual("Choose The Patient to Merge (All data will be deleted)", f.lblHeading.Text)
         Dim dup As Patient = DoubleClick(2)

@@ -22,6 +22,7 @@ Public Class DBFunctionTests
         Assert.AreEqual("'O''Neil'", DBFunction.StringToDB("O'Neil", False, False))
         Assert.AreEqual("'1'", DBFunction.BoolToDB("TRUE"))
         Assert.AreEqual("'0'", DBFunction.BoolToDB("false"))
+        Assert.AreEqual("null", DBFunction.BoolToDB(""))
     End Sub
 
     <Test>
@@ -39,6 +40,13 @@ Public Class DBFunctionTests
         Assert.AreEqual("'1980-03-05 23:59:59'", DBFunction.TimeStampToDB(d, DBFunction.TimeRange.Max))
         Assert.AreEqual("'1980-03-05 00:00:00'", DBFunction.TimeStampToDB(d, DBFunction.TimeRange.Min))
         Assert.AreEqual(New DateTime(2000, 1, 2, 14, 5, 30), DBFunction.CombineDateTime(New DateTime(2000, 1, 2, 9, 0, 0), d))
+    End Sub
+
+    <Test>
+    Public Sub IconToDBHoldsOnlyTheSavedIcon()
+        Dim saved As New IO.MemoryStream
+        SystemIcons.Application.Save(saved)
+        Assert.AreEqual(saved.ToArray(), DBFunction.IconToDB(SystemIcons.Application))
     End Sub
 
     <Test>
@@ -116,6 +124,9 @@ Public Class PatientTests
         Assert.AreEqual("18 Mths", p.StrAge)
         p.DOB = Today.AddMonths(-38)
         Assert.AreEqual("3 Yrs 2 Mths", p.StrAge)
+        p.DOB = Today.AddYears(-2).AddDays(1)
+        Assert.AreEqual("23 Mths", p.StrAge)
+        Assert.AreEqual(1, p.Age)
     End Sub
 End Class
 

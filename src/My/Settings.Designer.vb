@@ -38,6 +38,20 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute()> _
+        Public ReadOnly Property DBUser() As String
+            Get
+                Return CType(Me("DBUser"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute()> _
+        Public ReadOnly Property DBPassword() As String
+            Get
+                Return CType(Me("DBPassword"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
