@@ -7,15 +7,18 @@
 Module Db
     Public ReadOnly TestDbPath As String = Environment.GetEnvironmentVariable("PATIENTMERGE_TEST_DB")
 
-    Function LoadedForm() As frmCorrPatient
-        Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\OBROVIK")
-            key.SetValue("DBPath", TestDbPath)
-        End Using
+    Sub New()
         Dim cfg As New Xml.XmlDocument
         cfg.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
         For Each setting As Xml.XmlElement In cfg.SelectNodes("//PatientMerge.My.MySettings/setting")
             Global.PatientMerge.My.MySettings.Default(setting.GetAttribute("name")) = setting.InnerText.Trim()
         Next
+    End Sub
+
+    Function LoadedForm() As frmCorrPatient
+        Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\OBROVIK")
+            key.SetValue("DBPath", TestDbPath)
+        End Using
         Global.PatientMerge.My.MyProject.Forms.frmCorrPatient.Show()
         Return Global.PatientMerge.My.MyProject.Forms.frmCorrPatient
     End Function
