@@ -2,7 +2,6 @@ Imports System.Data
 Imports System.Text
 Imports System.IO
 Imports System.Globalization
-Imports PatientMerge.DBFunction
 
 Public Class DBFunction
     Public Const MIN_DB_VERSION As Integer = 100

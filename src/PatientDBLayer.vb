@@ -1,4 +1,3 @@
-Imports FirebirdSql
 Imports FirebirdSql.Data.FirebirdClient
 
 
