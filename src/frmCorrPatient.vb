@@ -14,7 +14,7 @@ Public Class frmCorrPatient
          
         Try
             Dim key As Microsoft.Win32.RegistryKey
-            key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\OBROVIK")
+            key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\OBROVIK")
             If Not key Is Nothing Then
                 DBPath = CStr(key.GetValue("DBPath"))
             End If
