@@ -76,14 +76,14 @@ Public Class DBFunction
         ' -1 is the in-memory marker for null. DBToInt returns -1 for a null column, so such
         ' values go back as SQL null. A real value of -1 cannot be stored through this path.
         If i = -1 Then
-            Return "null" & ""
+            Return "null"
         End If
 
         Return i & ""
     End Function
     Public Shared Function LngToDB(ByVal i As Long) As String
         If i = -1 Then
-            Return "null" & ""
+            Return "null"
         End If
 
         Return i & ""
@@ -92,7 +92,7 @@ Public Class DBFunction
     ' replace null values with the appropriate word
     Public Shared Function SngToDB(ByVal i As Decimal) As String
         If i = -1 Then
-            Return "null" & ""
+            Return "null"
         End If
 
         Return i & ""
@@ -101,7 +101,7 @@ Public Class DBFunction
     ' replace null Numbers with the appropriate word
     Public Shared Function NumToDB(ByVal i As Double) As String
         If i = -1 Then
-            Return "null" & ""
+            Return "null"
         End If
 
         Return i & ""
@@ -634,9 +634,9 @@ Public Class DBFunction
         ' Matches "true" and "false" in any letter case and writes the quoted digit '1' or '0'.
         ' Anything else is written as SQL null.
         If StrComp(str, "true", CompareMethod.Text) = 0 Then
-            Return "'" & "1" & "'"
+            Return "'1'"
         ElseIf StrComp(str, "false", CompareMethod.Text) = 0 Then
-            Return "'" & "0" & "'"
+            Return "'0'"
         Else
             Return "null"
         End If
