@@ -519,17 +519,13 @@ Public Class Patient
         Get
             Dim i As Integer = 0
             Dim dTo As DateTime
-            Dim count As Integer = 0
             Dim Yr As Integer = 0
             Dim rtnint As Integer = 0
-            Dim isveryold As Boolean
 
             dTo = Now
             Dim intAge As Integer = DateDiff(DateInterval.Month, DOB, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
             ' Abs makes a birth date in the future read as a positive age.
             intAge = Math.Abs(intAge)
-            i = 0
-            count = 0
             Yr = Math.Floor(intAge / 12)
             Dim Mths As Integer = intAge Mod 12
 
@@ -540,12 +536,10 @@ Public Class Patient
                 Yr = Math.Floor((intAge - 1) / 12)
                 Mths = (intAge - 1) Mod 12
             End If
-            rtnint = 0
             If Yr > 1 Then
                 Return Yr.ToString & " Yrs " & Mths.ToString & " Mths"
             Else
                 '   its 0 or 1yr   
-                rtnint = 0
                 rtnint = (Yr * 12) + Mths
                 Return rtnint.ToString & " Mths"
             End If
@@ -560,15 +554,12 @@ Public Class Patient
         Get
             Dim i As Integer = 0
             Dim dTo As DateTime
-            Dim count As Integer = 0
             Dim Yr As Integer = 0
             Dim isveryold As Boolean
 
             dTo = Now
             Dim intAge As Integer = DateDiff(DateInterval.Month, DOB, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
             intAge = Math.Abs(intAge)
-            i = 0
-            count = 0
             Yr = Math.Floor(intAge / 12)
             Dim Mths As Integer = intAge Mod 12
 
