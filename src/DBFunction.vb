@@ -12,9 +12,7 @@ Public Class DBFunction
     Public Shared Function CombineDateTime(ByVal dt As DateTime, ByVal tm As DateTime) As DateTime
 
         ' Milliseconds are dropped. The date parts come from dt and the time parts from tm.
-        Dim dtRes As New DateTime(dt.Year, dt.Month, dt.Day, tm.Hour, tm.Minute, tm.Second)
-
-        Return dtRes
+        Return New DateTime(dt.Year, dt.Month, dt.Day, tm.Hour, tm.Minute, tm.Second)
 
     End Function
     ' ==================================================================================
@@ -52,7 +50,6 @@ Public Class DBFunction
     Public Shared Function DBToFontStyle(ByVal fs As Object) As Drawing.FontStyle
 
         Dim i As Integer = DBToInt(fs)
-        Dim tmp As FontStyle
         Dim res As FontStyle
 
         Dim values As Integer() = CType(System.Enum.GetValues(GetType(FontStyle)), Integer())
@@ -61,8 +58,7 @@ Public Class DBFunction
         For idx As Integer = values.Length - 1 To 0 Step -1
             Dim fontStyleVal As Integer = values(idx)
             If fontStyleVal <= i Then
-                tmp = Drawing.FontStyle.Parse(GetType(FontStyle), CStr(fontStyleVal))
-                res = res Or tmp
+                res = res Or CType(fontStyleVal, FontStyle)
                 i = i - fontStyleVal
             End If
         Next
@@ -337,13 +333,13 @@ Public Class DBFunction
 
         ' Only the time of day is written, as a quoted HH:mm:ss literal. MinValue and MaxValue are
         ' written as null.
-        Return "'" & DateTime.Parse(mdate).ToString("HH:mm:ss") & "'"
+        Return "'" & mdate.ToString("HH:mm:ss") & "'"
 
     End Function
 
     Public Shared Function TimeToDBForGrid(ByVal mdate As DateTime) As String
         ' For example, 14:05:30 shows as "14:05 hrs". Seconds are dropped.
-        Return DateTime.Parse(mdate).ToString("HH:mm") & " hrs"
+        Return mdate.ToString("HH:mm") & " hrs"
     End Function
 
     'determine whether a string is null or ""
@@ -504,7 +500,7 @@ Public Class DBFunction
             ' MinValue.
             strPattern = "dd\/MM\/yyyy"
             DateTimeMon.ShortDatePattern = strPattern
-            res = CDate(DateTime.ParseExact(str, "d", DateTimeMon))
+            res = DateTime.ParseExact(str, "d", DateTimeMon)
         Catch ex As Exception
             Return DateTime.MinValue
         End Try
@@ -521,7 +517,7 @@ Public Class DBFunction
             ' but "14:05" gives MinValue.
             strPattern = "HH\:mm\:ss"
             DateTimeMon.ShortTimePattern = strPattern
-            res = CDate(DateTime.ParseExact(str, "t", DateTimeMon))
+            res = DateTime.ParseExact(str, "t", DateTimeMon)
         Catch ex As Exception
             Return DateTime.MinValue
         End Try
@@ -622,9 +618,7 @@ Public Class DBFunction
     Private Shared Encoder As New ASCIIEncoding()
     ' used for blob parameters as blobs are already converted into strings
     Public Shared Function BlobToDB(ByVal obj As String) As Byte()
-        Dim b() As Byte = Encoder.GetBytes(obj)
-
-        Return b
+        Return Encoder.GetBytes(obj)
     End Function
     Public Function StringToBlobDB(ByVal img As String) As Byte()
         Return Encoder.GetBytes(img)
@@ -686,16 +680,13 @@ Public Class DBFunction
     ' */
     Public Shared Function isSameDate(ByVal dt1 As DateTime, ByVal dt2 As DateTime) As Boolean
         ' The time of day is ignored on both sides.
-        Dim v As DateTime = dt1.Date
-        Return (v.Equals(dt2.Date))
+        Return dt1.Date.Equals(dt2.Date)
     End Function
 
     Public Shared Function compareTime(ByVal t1 As DateTime, ByVal t2 As DateTime) As Integer
 
         ' The date part is ignored. The result is negative, zero or positive, as with CompareTo.
-        Dim dd1 As TimeSpan = t1.TimeOfDay
-        Dim dd2 As TimeSpan = t2.TimeOfDay
-        Return dd1.CompareTo(dd2)
+        Return t1.TimeOfDay.CompareTo(t2.TimeOfDay)
     End Function
 
     ''' <summary>
