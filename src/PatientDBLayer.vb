@@ -58,7 +58,7 @@ Public Class PatientDBLayer
             Dim rdr As FbDataReader = command.ExecuteReader
 
             While rdr.Read
-                pat = New Patient(CInt((rdr.Item("patient_id")).ToString))
+                pat = New Patient(CInt(rdr.Item("patient_id")))
                 setPatientDetails(rdr, pat, False)
                 ' setPatientDetails assigns every property, so dirty state is reset only after
                 ' loading.
@@ -98,7 +98,7 @@ Public Class PatientDBLayer
         End If
 
         p.IsHead = DBToBool(reader("PATIENT_FAMILY_HEAD"))
-        p.sex = (reader("patient_sex")).ToString
+        p.sex = reader("patient_sex").ToString
         ' The column records activity, so it is negated to fill isInactive.
         p.isInactive = Not DBToBool(reader("PATIENT_ACTIVE").ToString)
         p.Deceased = DBToBool(reader("PATIENT_DECEASED").ToString)
