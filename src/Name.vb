@@ -117,7 +117,7 @@ Public Class Name
         OnPropertyChangedMethod("firstName")
     End Sub
 
-    Protected Sub OnTmiddleInitialChanged(ByVal e As EventArgs)
+    Protected Sub OnmiddleInitialChanged(ByVal e As EventArgs)
         RaiseEvent middleInitialChanged(Me, e)
         OnPropertyChangedMethod("middleInitial")
     End Sub
