@@ -238,41 +238,41 @@ Public Class Name
             Return 0
         End If
         Dim compareResult As Integer
-        Dim comparePatient1 As Name = DirectCast(x, Name)
-        Dim comparePatient2 As Name = DirectCast(y, Name)
+        Dim compareName1 As Name = DirectCast(x, Name)
+        Dim compareName2 As Name = DirectCast(y, Name)
 
         '   sorting names
-        compareResult = String.Compare(comparePatient1.title, _
-                comparePatient2.title)
+        compareResult = String.Compare(compareName1.title, _
+                compareName2.title)
         If compareResult <> 0 Then
             Return compareResult  '   sort ascending 
         End If
 
-        compareResult = String.Compare(comparePatient1.firstName, _
-                comparePatient2.firstName)
+        compareResult = String.Compare(compareName1.firstName, _
+                compareName2.firstName)
         If compareResult <> 0 Then
             Return compareResult  '   sort ascending 
         End If
 
-        compareResult = String.Compare(comparePatient1.lastName, _
-                comparePatient2.lastName)
+        compareResult = String.Compare(compareName1.lastName, _
+                compareName2.lastName)
         If compareResult <> 0 Then
             Return compareResult  '   sort ascending 
 
         End If
-        compareResult = String.Compare(comparePatient1.title, _
-                comparePatient2.title)
+        compareResult = String.Compare(compareName1.title, _
+                compareName2.title)
         If compareResult <> 0 Then
             Return compareResult  '   sort ascending 
         End If
-        compareResult = String.Compare(comparePatient1.middleInitial, _
-                comparePatient2.middleInitial)
+        compareResult = String.Compare(compareName1.middleInitial, _
+                compareName2.middleInitial)
         If compareResult <> 0 Then
             Return compareResult '   sort ascending 
         End If
 
-        compareResult = String.Compare(comparePatient1.prefName, _
-            comparePatient2.prefName)
+        compareResult = String.Compare(compareName1.prefName, _
+            compareName2.prefName)
         If compareResult <> 0 Then Return compareResult '   sort ascending 
 
         Return 0
