@@ -404,7 +404,7 @@ Public Class Patient
             makeDirty()
         End Set
     End Property
-    Public Property PatientAgrencyCode() As String
+    Public Property PatientAgencyCode() As String
         Get
             Return Me.m_PatientAgencyCode
         End Get

@@ -107,7 +107,7 @@ Public Class PatientDBLayer
         p.DNACount = DBToInt(reader, "PATIENT_APP_DNA", False)
         p.APPCount = DBToInt(reader, "PATIENT_APP_COUNT", False)
         p.PatientBillType = DBtoString(reader("PATIENT_BILLING_TYPE"))
-        p.PatientAgrencyCode = DBtoString(reader("PATIENT_BILL_AGENCY_CODE"))
+        p.PatientAgencyCode = DBtoString(reader("PATIENT_BILL_AGENCY_CODE"))
 
         Dim remindDate As Date = DBToDate(reader("PATIENT_NEXT_INCOMP_REMIND_DATE"))
         ' Only the date part is compared, so a reminder dated today already counts as current.
