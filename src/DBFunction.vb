@@ -31,8 +31,8 @@ Public Class DBFunction
         ' Chr(255) becomes a quote, Chr(254) a semicolon, Chr(253) a CR and Chr(252) an LF.
         strInput = strInput.Replace(Chr(255), "'"c)
         strInput = strInput.Replace(Chr(254), ";"c)
-        strInput = strInput.Replace(Chr(253), Chr(13))
-        strInput = strInput.Replace(Chr(252), Chr(10))
+        strInput = strInput.Replace(Chr(253), vbCr)
+        strInput = strInput.Replace(Chr(252), vbLf)
         Return strInput
     End Function
 
