@@ -449,12 +449,12 @@ Public Class DBFunction
     ''' <summary>
     ''' Stored as a signed ARGB integer. For example, opaque red is -65536.
     ''' </summary>
-    Public Shared Function ColorToDB(ByVal str As System.Drawing.Color) As Integer
-        Return str.ToArgb()
+    Public Shared Function ColorToDB(ByVal clr As System.Drawing.Color) As Integer
+        Return clr.ToArgb()
     End Function
-    Public Shared Function ColorToDBStr(ByVal str As System.Drawing.Color) As String
+    Public Shared Function ColorToDBStr(ByVal clr As System.Drawing.Color) As String
         ' The colour name goes through StringToDB, so it is stored upper-cased and quoted.
-        Return StringToDB(str.Name)
+        Return StringToDB(clr.Name)
     End Function
     ''' <summary>
     ''' A null or unreadable column falls back to White.
