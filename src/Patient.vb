@@ -526,16 +526,15 @@ Public Class Patient
             Dim intAge As Integer = DateDiff(DateInterval.Month, DOB, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
             ' Abs makes a birth date in the future read as a positive age.
             intAge = Math.Abs(intAge)
-            Yr = Math.Floor(intAge / 12)
-            Dim Mths As Integer = intAge Mod 12
 
             i = dTo.Day
 
-            ' The one-month correction borrows from the years when the remainder is zero.
+            ' The month not yet completed is taken off before splitting into years and months.
             If (Me.DOB.Day > i) And (intAge <> 0) Then
-                Yr = Math.Floor((intAge - 1) / 12)
-                Mths = (intAge - 1) Mod 12
+                intAge = intAge - 1
             End If
+            Yr = Math.Floor(intAge / 12)
+            Dim Mths As Integer = intAge Mod 12
             If Yr > 1 Then
                 Return Yr.ToString & " Yrs " & Mths.ToString & " Mths"
             Else
